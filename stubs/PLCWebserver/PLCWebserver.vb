@@ -31,6 +31,7 @@ Module PLCWebserver
     Sub Serve(ByVal stream As NetworkStream, ByVal usr As String, ByVal encryptedPW As String, ByVal channels As String)
         Dim reader As New StreamReader(stream, Text.Encoding.ASCII)
         reader.ReadLine() ' the request, "GET /TLcomm"
+        ' Or, not OrElse: all three lines are read before a refusal, so none is left unread at close.
         If reader.ReadLine() <> usr Or reader.ReadLine() <> encryptedPW Then
             Send(stream, "NG Login refused")
             Return
