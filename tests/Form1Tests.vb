@@ -7,7 +7,7 @@ Imports WindowsApplication1
 Imports Xunit
 
 ' Starts the PLC webserver stand-in on a free port of this machine, with the user samples, the
-' password 1234 and the input channels 3C and A5.
+' password 1234 and the input channels 3C and A5, or the channels given.
 Public Class PLCWebserverFixture
     Implements IDisposable
 
@@ -15,8 +15,12 @@ Public Class PLCWebserverFixture
     Private ReadOnly server As Process
 
     Public Sub New()
+        Me.New("3CA5")
+    End Sub
+
+    Friend Sub New(ByVal channels As String)
         Dim exe As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "PLCWebserver.exe")
-        server = Process.Start(New ProcessStartInfo("mono", $"""{exe}"" {Port} samples 1234 3CA5") With {
+        server = Process.Start(New ProcessStartInfo("mono", $"""{exe}"" {Port} samples 1234 {channels}") With {
             .UseShellExecute = False, .RedirectStandardOutput = True})
         server.StandardOutput.ReadLine() ' "Listening on ...", once it takes connections
     End Sub
@@ -73,6 +77,15 @@ Public Class Form1Tests
     <Fact>
     Public Sub NoServerShowsTheSocketException()
         Assert.Contains("SocketException", Connect(PLCWebserverFixture.FreePort(), "1234"))
+    End Sub
+
+    <Fact>
+    Public Sub ReplyLongerThanOneReadIsReadWhole()
+        ' 70 channels make a 150-byte IR reply, which takes both of sendOnce's reads.
+        Dim channels As String = "3CA5" & New String("0"c, 136)
+        Using longServer As New PLCWebserverFixture(channels)
+            Assert.Contains("Received:@01IR" & channels & "5E*", Connect(longServer.Port, "1234"))
+        End Using
     End Sub
 
     <Fact>

@@ -5,12 +5,13 @@ Imports FServerSupport
 Public Class Form1
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        Dim client As TcpClient = Nothing
         Try
 
             'open connection to remote hosts
             TextBox1.AppendText("Contacting PLC Webserver: " & IPAddr.Text & ":" _
                                 & PortNo.Text & vbCrLf)
-            Dim client As New TcpClient(IPAddr.Text, PortNo.Text)
+            client = New TcpClient(IPAddr.Text, PortNo.Text)
             Dim stream As NetworkStream = client.GetStream
 
             ' check response time of > 1 second
@@ -37,12 +38,12 @@ Public Class Form1
                 End If
             End If
 
-            stream.Close()
-            client.Close()
-
         Catch ex As SocketException
             Console.WriteLine("SocketException: {0}", ex)
             TextBox1.AppendText(ex.ToString)
+        Finally
+            ' Closing the client closes its stream too.
+            If client IsNot Nothing Then client.Close()
         End Try
     End Sub
 
@@ -142,7 +143,8 @@ Public Class Form1
             End If
 
             ' read stays 0 when the second read was skipped, so this loop only runs to append the
-            ' second chunk after the first.
+            ' second chunk after the first, once readbuffer has room for both.
+            ReDim Preserve readbuffer(written + read - 1)
             For i As Integer = 0 To read - 1
                 readbuffer(written + i) = readbuffer2(i)
             Next
