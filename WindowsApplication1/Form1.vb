@@ -59,8 +59,8 @@ Public Class Form1
     ''' </remarks>
     Function ConnectToServer(ByRef stream As NetworkStream, ByVal usr As String, ByVal pw As String) As String
         Dim cmd As String
-        Dim encryptPW As String
-        Dim written, read As Integer
+        Dim reply As String
+        Dim firstRead As Integer
 
         Try
             ' Request raw TCP stream
@@ -74,16 +74,15 @@ Public Class Form1
             ' send TCP 
             Dim readbuffer(127) As Byte
             stream.Write(writebuffer, 0, writebuffer.Length)
-            written = stream.Read(readbuffer, 0, readbuffer.Length)
-            encryptPW = System.Text.Encoding.ASCII.GetString(readbuffer, 0, written)
+            firstRead = stream.Read(readbuffer, 0, readbuffer.Length)
+            reply = System.Text.Encoding.ASCII.GetString(readbuffer, 0, firstRead)
 
-            'Check second authentication string
+            ' Read past the second authentication string, which is not checked
             If stream.DataAvailable Then
-                read = stream.Read(readbuffer, 0, readbuffer.Length)
-                Dim authString As String = System.Text.Encoding.ASCII.GetString(readbuffer, 0, read)
+                stream.Read(readbuffer, 0, readbuffer.Length)
             End If
 
-            Return encryptPW
+            Return reply
         Catch ex As IO.IOException
             Dim err As String = "No response from server"
             Console.WriteLine(err)
@@ -122,7 +121,7 @@ Public Class Form1
     ''' </summary>
     ''' <remarks>Does not check for FCS.</remarks>
     Function sendOnce(ByRef stream As NetworkStream, ByVal command As String) As String
-        Dim written, read As Integer
+        Dim firstRead, secondRead As Integer
 
         Try
             Dim readbuffer(127) As Byte
@@ -131,24 +130,24 @@ Public Class Form1
             Dim writebuffer As Byte() = System.Text.Encoding.ASCII.GetBytes(command & vbCrLf)
             stream.Write(writebuffer, 0, writebuffer.Length)
 
-            written = stream.Read(readbuffer, 0, readbuffer.Length)
-            If written = 0 Then
+            firstRead = stream.Read(readbuffer, 0, readbuffer.Length)
+            If firstRead = 0 Then
                 Return ""
             End If
 
             ' A reply that does not end in a line feed gets one more read. Only two reads are ever
             ' made, so a longer reply arrives cut short.
-            If readbuffer(written - 1) <> &HA Then
-                read = stream.Read(readbuffer2, 0, readbuffer2.Length)
+            If readbuffer(firstRead - 1) <> &HA Then
+                secondRead = stream.Read(readbuffer2, 0, readbuffer2.Length)
             End If
 
-            ' read stays 0 when the second read was skipped, so this loop only runs to append the
-            ' second chunk after the first, once readbuffer has room for both.
-            ReDim Preserve readbuffer(written + read - 1)
-            For i As Integer = 0 To read - 1
-                readbuffer(written + i) = readbuffer2(i)
+            ' secondRead stays 0 when the second read was skipped, so this loop only runs to append
+            ' the second chunk after the first, once readbuffer has room for both.
+            ReDim Preserve readbuffer(firstRead + secondRead - 1)
+            For i As Integer = 0 To secondRead - 1
+                readbuffer(firstRead + i) = readbuffer2(i)
             Next
-            Return System.Text.Encoding.ASCII.GetString(readbuffer, 0, written + read)
+            Return System.Text.Encoding.ASCII.GetString(readbuffer, 0, firstRead + secondRead)
 
         Catch ex As IO.IOException
             Dim err As String = "No response from server"
@@ -207,8 +206,8 @@ Public Class Form1
     End Function
 
     ''' <summary>
-    ''' verifyFSC
-    ''' Verify FSC of response from PLC
+    ''' verifyFCS
+    ''' Verify FCS of response from PLC
     ''' </summary>
     ''' <param name="str">FCS-appended PLC response</param>
     ''' <returns>Return <true>True</true> if FCS is valid</returns>
@@ -219,10 +218,10 @@ Public Class Form1
         If starPos < 2 Then
             Return False
         End If
-        Dim sub1 As String = str.Substring(0, starPos)
-        Dim xor8 As Integer = Val("&h" & sub1.Substring(sub1.Length - 2, 2))
+        Dim beforeStar As String = str.Substring(0, starPos)
+        Dim xor8 As Integer = Val("&h" & beforeStar.Substring(beforeStar.Length - 2, 2))
 
-        If xor8 = computeFCS(sub1.Substring(0, sub1.Length - 2)) Then
+        If xor8 = computeFCS(beforeStar.Substring(0, beforeStar.Length - 2)) Then
             Return True
         End If
         Return False
